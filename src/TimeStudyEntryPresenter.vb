@@ -268,7 +268,7 @@ Public Class TimeStudyEntryPresenter
             Next
             ' Sorted by UserID so the list order stays stable whatever order the agencies and
             ' service return.
-            _Users.SortList("UserID", ComponentModel.ListSortDirection.Ascending)
+            _Users.SortList("UserID", System.ComponentModel.ListSortDirection.Ascending)
             Return _Users
         End Get
     End Property
@@ -438,7 +438,7 @@ Public Class TimeStudyEntryPresenter
                     timeStudyActivity.TotalMinutes += timeStudyActivity.MinuteNr
                 End If
             Next
-            TimeStudyEntry.cTimeStudyActivityList.SortList("ShortDescription", ComponentModel.ListSortDirection.Ascending)
+            TimeStudyEntry.cTimeStudyActivityList.SortList("ShortDescription", System.ComponentModel.ListSortDirection.Ascending)
         Next
     End Sub
 

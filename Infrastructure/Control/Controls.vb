@@ -1,0 +1,164 @@
+Namespace Infrastructure.Control
+
+    Public Enum AcceptedType
+        Character
+        Numeric
+    End Enum
+
+    Public Class WICComboBox
+        Inherits ComboBox
+        Public Property AllowNull As Boolean
+        Public Property MyActiveList As IList
+        Public Property MyList As IList
+        Public Property [ReadOnly] As Boolean
+        Public Property Type As AcceptedType
+    End Class
+
+    ''' <summary>
+    ''' A grid whose Add and Remove row buttons are enabled only while it is editable.
+    ''' </summary>
+    Public Class WICDataGridView
+        Inherits DataGridView
+        Private _addRowButton, _removeRowButton As Button
+
+        ''' <summary>
+        ''' The row whose cell edit began last, or -1.
+        ''' </summary>
+        Public Property RowEditing As Integer = -1
+        Public Property RowValid As Boolean = True
+
+        Public Property AddRowButton As Button
+            Get
+                Return _addRowButton
+            End Get
+            Set(ByVal value As Button)
+                _addRowButton = value
+                SetRowButtons()
+            End Set
+        End Property
+
+        Public Property RemoveRowButton As Button
+            Get
+                Return _removeRowButton
+            End Get
+            Set(ByVal value As Button)
+                _removeRowButton = value
+                SetRowButtons()
+            End Set
+        End Property
+
+        Public Sub SetGridStyle()
+            For Each column As DataGridViewColumn In Columns
+                column.SortMode = DataGridViewColumnSortMode.NotSortable
+            Next
+        End Sub
+
+        Protected Overrides Sub OnReadOnlyChanged(ByVal e As EventArgs)
+            MyBase.OnReadOnlyChanged(e)
+            SetRowButtons()
+        End Sub
+
+        Protected Overrides Sub OnEnabledChanged(ByVal e As EventArgs)
+            MyBase.OnEnabledChanged(e)
+            SetRowButtons()
+        End Sub
+
+        Protected Overrides Sub OnCellBeginEdit(ByVal e As DataGridViewCellCancelEventArgs)
+            RowEditing = e.RowIndex
+            MyBase.OnCellBeginEdit(e)
+        End Sub
+
+        Protected Overrides Sub OnDataBindingComplete(ByVal e As DataGridViewBindingCompleteEventArgs)
+            If e.ListChangedType = ListChangedType.Reset Then RowEditing = -1
+            MyBase.OnDataBindingComplete(e)
+        End Sub
+
+        Private Sub SetRowButtons()
+            For Each rowButton As Button In {_addRowButton, _removeRowButton}
+                If rowButton IsNot Nothing Then rowButton.Enabled = Enabled AndAlso Not [ReadOnly]
+            Next
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' Extends text boxes with the kind of value they accept. A Numeric box lets in only digits,
+    ''' a leading minus where it can be negative, and at most IntegerLength digits when that is set.
+    ''' </summary>
+    Public Class WICExtender
+        Inherits Component
+
+        Private Class Settings
+            Public Required, CanBeNegative As Boolean
+            Public IntegerLength As Byte
+            Public ValueType As AcceptedType
+        End Class
+
+        Private ReadOnly _settings As New Dictionary(Of System.Windows.Forms.Control, Settings)
+
+        Public Sub SetRequired(ByVal control As System.Windows.Forms.Control, ByVal value As Boolean)
+            SettingsOf(control).Required = value
+        End Sub
+
+        Public Sub SetCanBeNegative(ByVal control As System.Windows.Forms.Control, ByVal value As Boolean)
+            SettingsOf(control).CanBeNegative = value
+        End Sub
+
+        Public Sub SetIntegerLength(ByVal control As System.Windows.Forms.Control, ByVal value As Byte)
+            SettingsOf(control).IntegerLength = value
+        End Sub
+
+        Public Sub SetValueType(ByVal control As System.Windows.Forms.Control, ByVal value As AcceptedType)
+            SettingsOf(control).ValueType = value
+        End Sub
+
+        Private Function SettingsOf(ByVal control As System.Windows.Forms.Control) As Settings
+            If Not _settings.ContainsKey(control) Then
+                _settings(control) = New Settings
+                AddHandler control.KeyPress, AddressOf OnKeyPress
+            End If
+            Return _settings(control)
+        End Function
+
+        Private Sub OnKeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
+            Dim settings As Settings = _settings(DirectCast(sender, System.Windows.Forms.Control))
+            Dim textBox As TextBox = TryCast(sender, TextBox)
+            If settings.ValueType <> AcceptedType.Numeric OrElse textBox Is Nothing OrElse Char.IsControl(e.KeyChar) Then Return
+            If e.KeyChar = "-"c Then
+                e.Handled = Not settings.CanBeNegative OrElse textBox.SelectionStart <> 0 OrElse textBox.Text.Contains("-")
+            ElseIf Char.IsDigit(e.KeyChar) Then
+                Dim digits As Integer = textBox.Text.Count(Function(c) Char.IsDigit(c)) - textBox.SelectedText.Count(Function(c) Char.IsDigit(c))
+                e.Handled = settings.IntegerLength > 0 AndAlso digits >= settings.IntegerLength
+            Else
+                e.Handled = True
+            End If
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' A Binding where an empty text gives Nothing to the data source, so a Nullable property
+    ''' is cleared, and a text is parsed to a Nullable property's own type.
+    ''' </summary>
+    Public Class WicBinding
+        Inherits Binding
+
+        Public Sub New(ByVal propertyName As String, ByVal dataSource As Object, ByVal dataMember As String, ByVal formattingEnabled As Boolean)
+            MyBase.New(propertyName, dataSource, dataMember, formattingEnabled)
+        End Sub
+
+        Public Sub New(ByVal propertyName As String, ByVal dataSource As Object, ByVal dataMember As String, ByVal formattingEnabled As Boolean,
+                       ByVal dataSourceUpdateMode As DataSourceUpdateMode, ByVal nullValue As Object, ByVal formatString As String)
+            MyBase.New(propertyName, dataSource, dataMember, formattingEnabled, dataSourceUpdateMode, nullValue, formatString)
+        End Sub
+
+        Protected Overrides Sub OnParse(ByVal cevent As ConvertEventArgs)
+            MyBase.OnParse(cevent)
+            Dim underlyingType As Type = Nullable.GetUnderlyingType(cevent.DesiredType)
+            If TypeOf cevent.Value Is String AndAlso CStr(cevent.Value).Trim() = String.Empty Then
+                cevent.Value = Nothing
+            ElseIf underlyingType IsNot Nothing AndAlso TypeOf cevent.Value Is String Then
+                cevent.Value = Convert.ChangeType(cevent.Value, underlyingType)
+            End If
+        End Sub
+    End Class
+
+End Namespace
