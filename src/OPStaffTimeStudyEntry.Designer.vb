@@ -343,7 +343,7 @@ Partial Class OPStaffTimeStudyEntry
         '
         Me.bsTimeStudyStaff.AllowNew = True
         Me.bsTimeStudyStaff.DataMember = "cFilteredTimeStudyStaffList"
-        Me.bsTimeStudyStaff.DataSource = GetType(TALMEBEX.TimeStudyEntry.Interface.BusinessEntities.cTimeStudyStaffDatasetEntity)
+        Me.bsTimeStudyStaff.DataSource = New TALMEBEX.TimeStudyEntry.Interface.BusinessEntities.cTimeStudyStaffDatasetEntity
         '
         'btnAddRow
         '
@@ -356,8 +356,8 @@ Partial Class OPStaffTimeStudyEntry
         '
         'bsTimeStudyActivity
         '
-        Me.bsTimeStudyActivity.DataMember = "cTimeStudyActivityList"
         Me.bsTimeStudyActivity.DataSource = Me.bsTimeStudyStaff
+        Me.bsTimeStudyActivity.DataMember = "cTimeStudyActivityList"
         Me.bsTimeStudyActivity.Sort = ""
         '
         'cboStaffPerson

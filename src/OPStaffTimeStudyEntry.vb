@@ -135,6 +135,9 @@ Public Class OPStaffTimeStudyEntry
         ' While False, the PositionChanged, SelectionChangeCommitted and EditingControlShowing
         ' handlers skip their work, so loading does not trigger them half-way.
         _dataBind = False
+        ' Bound while its date list is still empty: Mono's BindingSource fails when a child source
+        ' is attached and the parent's first list already holds rows.
+        bsTimeStudyStaff.DataSource = _presenter.Data
         ' Without setAccess the staff person cannot be changed. The flag tells ValidateUI whether
         ' it may enable the combo again.
         If Not _presenter.setAccess Then

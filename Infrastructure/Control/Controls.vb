@@ -47,9 +47,13 @@ Namespace Infrastructure.Control
             End Set
         End Property
 
+        ''' <summary>
+        ''' Columns do not sort, and hidden columns take no share of the fill width.
+        ''' </summary>
         Public Sub SetGridStyle()
             For Each column As DataGridViewColumn In Columns
                 column.SortMode = DataGridViewColumnSortMode.NotSortable
+                If Not column.Visible Then column.AutoSizeMode = DataGridViewAutoSizeColumnMode.None
             Next
         End Sub
 
@@ -135,8 +139,9 @@ Namespace Infrastructure.Control
     End Class
 
     ''' <summary>
-    ''' A Binding where an empty text gives Nothing to the data source, so a Nullable property
-    ''' is cleared, and a text is parsed to a Nullable property's own type.
+    ''' A Binding that shows values in its FormatString, where an empty text gives Nothing to the
+    ''' data source, so a Nullable property is cleared, and a text is parsed to a Nullable
+    ''' property's own type.
     ''' </summary>
     Public Class WicBinding
         Inherits Binding
@@ -148,6 +153,13 @@ Namespace Infrastructure.Control
         Public Sub New(ByVal propertyName As String, ByVal dataSource As Object, ByVal dataMember As String, ByVal formattingEnabled As Boolean,
                        ByVal dataSourceUpdateMode As DataSourceUpdateMode, ByVal nullValue As Object, ByVal formatString As String)
             MyBase.New(propertyName, dataSource, dataMember, formattingEnabled, dataSourceUpdateMode, nullValue, formatString)
+        End Sub
+
+        Protected Overrides Sub OnFormat(ByVal cevent As ConvertEventArgs)
+            If FormatString <> String.Empty AndAlso TypeOf cevent.Value Is IFormattable Then
+                cevent.Value = DirectCast(cevent.Value, IFormattable).ToString(FormatString, FormatInfo)
+            End If
+            MyBase.OnFormat(cevent)
         End Sub
 
         Protected Overrides Sub OnParse(ByVal cevent As ConvertEventArgs)

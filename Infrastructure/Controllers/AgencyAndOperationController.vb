@@ -19,11 +19,11 @@ End Namespace
 
 Namespace LAClinicCountiesController.Interface.Services
     Public Interface ILocalAgencyService
-        Function GetLocalAgencies(ByVal includeInactive As Boolean, ByVal withClinics As Boolean) As ClientList(Of BusinessEntities.cLocalAgency)
+        Function GetLocalAgencies(ByVal includeInactive As Boolean, ByVal forceRefresh As Boolean) As ClientList(Of BusinessEntities.cLocalAgency)
         ''' <summary>
         ''' The agencies of the clinics that the logged-in user is assigned to.
         ''' </summary>
-        Function GetMyLocalAgencies(ByVal includeInactive As Boolean, ByVal allClinics As Boolean, ByVal withClinics As Boolean) As ClientList(Of BusinessEntities.cLocalAgency)
+        Function GetMyLocalAgencies(ByVal includeInactive As Boolean, ByVal allClinics As Boolean, ByVal forceRefresh As Boolean) As ClientList(Of BusinessEntities.cLocalAgency)
     End Interface
 End Namespace
 
@@ -57,8 +57,8 @@ End Namespace
 
 Namespace OperationController.Interface.Services
     Public Interface IOperationService
-        Function GetTimeStudies(ByVal LA_ID As Guid, ByVal includeInactive As Boolean, ByVal currentOnly As Boolean, ByVal openOnly As Boolean) As ClientList(Of BusinessEntities.cTimeStudyReadOnly)
-        Function GetTimeStudyActivityTypes(ByVal activeOnly As Boolean, ByVal includeAllStaffTypes As Boolean) As ClientList(Of BusinessEntities.cTimeStudyActivityTypeReadOnly)
+        Function GetTimeStudies(ByVal LA_ID As Guid, ByVal includeInactive As Boolean, ByVal currentOnly As Boolean, ByVal forceRefresh As Boolean) As ClientList(Of BusinessEntities.cTimeStudyReadOnly)
+        Function GetTimeStudyActivityTypes(ByVal activeOnly As Boolean, ByVal forceRefresh As Boolean) As ClientList(Of BusinessEntities.cTimeStudyActivityTypeReadOnly)
     End Interface
 End Namespace
 

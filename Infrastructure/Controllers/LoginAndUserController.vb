@@ -73,7 +73,7 @@ End Namespace
 
 Namespace CodeController.Interface.Services
     Public Interface ICodeService
-        Function GetCodeList(ByVal codeTypeID As Integer, ByVal includeInactive As Boolean) As BusinessEntities.cCodeType
+        Function GetCodeList(ByVal codeTypeID As Integer, ByVal forceRefresh As Boolean) As BusinessEntities.cCodeType
     End Interface
 End Namespace
 

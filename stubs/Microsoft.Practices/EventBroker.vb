@@ -55,7 +55,7 @@ Namespace CompositeUI.EventBroker
         Public Sub Register(ByVal item As Object)
             For Each evt As EventInfo In item.GetType().GetEvents()
                 For Each attr As EventPublicationAttribute In evt.GetCustomAttributes(GetType(EventPublicationAttribute), True)
-                    Dim handler As [Delegate] = [Delegate].CreateDelegate(evt.EventHandlerType, New Publisher With {.Broker = Me, .Topic = attr.Topic}, "Publish")
+                    Dim handler As [Delegate] = [Delegate].CreateDelegate(evt.EventHandlerType, New Publisher With {.Broker = Me, .Topic = attr.Topic}, GetType(Publisher).GetMethod("Publish"))
                     evt.AddEventHandler(item, handler)
                     _publications.Add(Tuple.Create(item, evt, handler))
                 Next
