@@ -16,10 +16,12 @@ Namespace Infrastructure.Interface.BusinessEntities
         End Function
 
         ''' <summary>
-        ''' Adds the matching items to into, after what it already holds.
+        ''' Fills into with the matching items in place of what it held.
         ''' </summary>
         Public Sub FindIntheList(ByVal fields As Hashtable, ByVal into As ClientList(Of T))
-            For Each item As T In Me.Where(Function(x) Matches(x, fields)).ToList()
+            Dim found As List(Of T) = Me.Where(Function(x) Matches(x, fields)).ToList()
+            into.Clear()
+            For Each item As T In found
                 into.Add(item)
             Next
         End Sub
