@@ -20,6 +20,7 @@ Namespace Infrastructure.Control
     Public Class WICDataGridView
         Inherits DataGridView
         Private _addRowButton, _removeRowButton As Button
+        Private _boundItemType As Type
 
         ''' <summary>
         ''' The row whose cell edit began last, or -1.
@@ -50,6 +51,28 @@ Namespace Infrastructure.Control
         ''' <summary>
         ''' Columns do not sort, and hidden columns take no share of the fill width.
         ''' </summary>
+        ''' <summary>
+        ''' Binds the columns again when the bound list starts to hold another type of item, as a
+        ''' child list does once its parent has a current row; Mono's grid keeps the first binding.
+        ''' </summary>
+        Protected Overrides Sub OnDataSourceChanged(ByVal e As EventArgs)
+            Dim source As IBindingList = TryCast(DataSource, IBindingList)
+            If source IsNot Nothing Then
+                RemoveHandler source.ListChanged, AddressOf OnSourceListChanged
+                AddHandler source.ListChanged, AddressOf OnSourceListChanged
+            End If
+            _boundItemType = ListBindingHelper.GetListItemType(DataSource, DataMember)
+            MyBase.OnDataSourceChanged(e)
+        End Sub
+
+        Private Sub OnSourceListChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs)
+            If e.ListChangedType = ListChangedType.Reset AndAlso ListBindingHelper.GetListItemType(DataSource, DataMember) IsNot _boundItemType Then
+                Dim source As Object = DataSource
+                DataSource = Nothing
+                DataSource = source
+            End If
+        End Sub
+
         Public Sub SetGridStyle()
             For Each column As DataGridViewColumn In Columns
                 column.SortMode = DataGridViewColumnSortMode.NotSortable
@@ -70,6 +93,17 @@ Namespace Infrastructure.Control
         Protected Overrides Sub OnCellBeginEdit(ByVal e As DataGridViewCellCancelEventArgs)
             RowEditing = e.RowIndex
             MyBase.OnCellBeginEdit(e)
+        End Sub
+
+        ''' <summary>
+        ''' Mono's grid leaves the old current cell while its rows are being reset, when that
+        ''' cell is already gone; there is nothing to leave then.
+        ''' </summary>
+        Protected Overrides Sub OnCellLeave(ByVal e As DataGridViewCellEventArgs)
+            Try
+                MyBase.OnCellLeave(e)
+            Catch ex As ArgumentOutOfRangeException
+            End Try
         End Sub
 
         Protected Overrides Sub OnDataBindingComplete(ByVal e As DataGridViewBindingCompleteEventArgs)

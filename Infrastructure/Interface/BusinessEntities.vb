@@ -34,6 +34,14 @@ Namespace Infrastructure.Interface.BusinessEntities
             item = FindFirstInTheList(fields)
         End Sub
 
+        ''' <summary>
+        ''' An item stands in the list once: adding one that the list holds leaves it as it is, so
+        ''' a new item that an AddingNew handler has already put in is not added again.
+        ''' </summary>
+        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As T)
+            If Not Contains(item) Then MyBase.InsertItem(index, item)
+        End Sub
+
         Public Sub SortList(ByVal propertyName As String, ByVal direction As ListSortDirection)
             Dim prop As PropertyDescriptor = TypeDescriptor.GetProperties(GetType(T))(propertyName)
             Dim sorted As List(Of T) = Me.OrderBy(Function(x) prop.GetValue(x)).ToList()
