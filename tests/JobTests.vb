@@ -111,4 +111,154 @@ Public Class JobTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub EnteringActivitiesTotalsTheDayAndLocksWhileInvalid()
+        Harness.Run(
+            Sub(h)
+                h.ClickEdit()
+                h.Click("btnAddRow")
+                Dim row As DataGridViewRow = h.Grid().Rows(0)
+                row.Cells("colActivity").Value = New Guid("33333333-0000-0000-0000-000000000001")
+                row.Cells("colHours").Value = CByte(7)
+                row.Cells("colMinutes").Value = CByte(30)
+                Assert.Equal("7 hr 30  min  ( 7.50 )", h.Label("lblAdministrationValue"))
+                Assert.Equal("7 hr 30  min  ( 7.50 )", h.Label("lblTotalHoursForDayValue"))
+                Assert.Equal("Staff meeting", row.Cells("colActivity").FormattedValue)
+                Assert.Equal("Staff meetings and trainings", row.Cells("colActivity").ToolTipText)
+                Assert.True(h.View.NavigatorControl.EnableNavigation)
+                h.Click("btnAddRow")
+                row = h.Grid().Rows(1)
+                row.Cells("colActivity").Value = New Guid("33333333-0000-0000-0000-000000000004")
+                row.Cells("colHours").Value = CByte(20)
+                Assert.Equal("1 Day 3 hr 30  min  ( 27.50 )", h.Label("lblTotalHoursForDayValue"))
+                Assert.Equal({"Total hours for the day cannot be more than 24."}, h.Shell.MessageList.Items.Cast(Of String)())
+                Assert.False(h.Ctl(Of ComboBox)("cboTimeStudyPeriod").Enabled)
+                Assert.False(h.View.NavigatorControl.EnableNavigation)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RemovingARowAsksAndMovesItToTheDeletedList()
+        Harness.Run(
+            Sub(h)
+                h.GoToDay(-15)
+                h.ClickEdit()
+                Assert.Equal("Delete Confirmation: Are you sure you want to delete this Time Study Entry record?",
+                             Harness.Answer(DialogResult.No, Sub() h.Click("btnRemoveRow")))
+                Assert.Equal(2, h.Grid().Rows.Count)
+                Harness.Answer(DialogResult.Yes, Sub() h.Click("btnRemoveRow"))
+                Assert.Equal(1, h.Grid().Rows.Count)
+                Assert.Equal(1, h.View.CurrentTimeStudyStaff.cTimeStudyActivityDeletedList.Count)
+                Assert.Equal("2 hr 00  min  ( 2.00 )", h.Label("lblTotalHoursForDayValue"))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ContactsAreBoundToTheDay()
+        Harness.Run(
+            Sub(h)
+                h.GoToDay(-15)
+                Dim contacts As TextBox = h.Ctl(Of TextBox)("txtNonScheduledContacts")
+                Assert.Equal("4", contacts.Text)
+                Assert.Equal(2, contacts.MaxLength)
+                h.ClickEdit()
+                contacts.Text = "12"
+                contacts.DataBindings(0).WriteValue()
+                Assert.Equal(12, h.View.CurrentTimeStudyStaff.ContactNr)
+                contacts.Text = ""
+                contacts.DataBindings(0).WriteValue()
+                Assert.False(h.View.CurrentTimeStudyStaff.ContactNr.HasValue)
+                Assert.True(h.Presenter.Data.CheckForModified)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SavingIsRefusedWhileInvalidAndOtherwiseStoresTheDay()
+        Harness.Run(
+            Sub(h)
+                h.ClickEdit()
+                h.Click("btnAddRow")
+                Assert.StartsWith("Save Information: Activity is required.",
+                                  Harness.Answer(DialogResult.OK, Sub() h.Shell.MenuBar.Items("Save").PerformClick()))
+            End Sub)
+        Harness.Run(
+            Sub(h)
+                h.GoToDay(-15)
+                h.ClickEdit()
+                Harness.Answer(DialogResult.Yes, Sub() h.Click("btnRemoveRow"))
+                Dim contacts As TextBox = h.Ctl(Of TextBox)("txtNonScheduledContacts")
+                contacts.Text = "7"
+                contacts.DataBindings(0).WriteValue()
+                h.Shell.MenuBar.Items("Save").PerformClick()
+                Assert.Equal("Ready", h.Shell.StatusText.Text)
+                Assert.True(contacts.ReadOnly)
+                Assert.False(h.Presenter.Data.CheckForModified)
+                Dim day = HostData.Load(h.Path).TimeStudyStaff.TimeStudyStaffList.Single(Function(d) d.ID = h.View.CurrentTimeStudyStaff.ID)
+                Assert.Equal(7, day.ContactNr)
+                Assert.Equal(1, day.TimeStudyActivityList.Count)
+                Assert.Equal("2 hr 00  min  ( 2.00 )", h.Label("lblTotalHoursForDayValue"))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ClosingWithChangesAsksToSave()
+        Dim changeContacts As Action(Of Harness) =
+            Sub(h)
+                h.GoToDay(-15)
+                h.ClickEdit()
+                Dim contacts As TextBox = h.Ctl(Of TextBox)("txtNonScheduledContacts")
+                contacts.Text = "9"
+                contacts.DataBindings(0).WriteValue()
+            End Sub
+        Harness.Run(
+            Sub(h)
+                changeContacts(h)
+                Assert.Equal("Save Confirmation: Do you want to save your changes?", Harness.Answer(DialogResult.Cancel, Sub() h.Shell.Close()))
+                Assert.Equal(1, h.Shell.Workspace.Controls.Count)
+                Harness.Answer(DialogResult.Yes, Sub() h.Shell.Close())
+                Assert.Equal(0, h.Shell.Workspace.Controls.Count)
+                Assert.Equal(0, h.Shell.MenuBar.Items.Count)
+                Assert.Contains(HostData.Load(h.Path).TimeStudyStaff.TimeStudyStaffList, Function(d) d.ContactNr.GetValueOrDefault() = 9)
+            End Sub)
+        Harness.Run(
+            Sub(h)
+                changeContacts(h)
+                Harness.Answer(DialogResult.No, Sub() h.Shell.Close())
+                Assert.True(h.Shell.IsDisposed)
+                Assert.DoesNotContain(HostData.Load(h.Path).TimeStudyStaff.TimeStudyStaffList, Function(d) d.ContactNr.GetValueOrDefault() = 9)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PresenterAnswersFromTheHostServices()
+        Harness.Run(
+            Sub(h)
+                Dim presenter As TimeStudyEntry.TimeStudyEntryPresenter = h.Presenter
+                Assert.Equal({"AD", "BF", "CS", "NE"}, presenter.CostCategoryCode.cCodeList.Select(Function(c) c.Code))
+                Assert.True(presenter.setUnitAccess("Time Study Entry").CanEdit)
+                Assert.Equal(Infrastructure.Interface.Level.FullAccess, presenter.GetUpdatelevel("Time Study Entry"))
+                Assert.Equal(Infrastructure.Interface.Level.FullAccess, presenter.GetViewLevel("Time Study Entry"))
+                Assert.Equal("jsmith", presenter.userName)
+                Assert.Equal(h.Services.Data.StfpID, presenter.StfpID)
+                Assert.Equal(h.Services.Data.SessionID, presenter.SessionID)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub StatusAndMessagesAreShownByTheShell()
+        Harness.Run(
+            Sub(h)
+                Dim statuses As New List(Of String)
+                AddHandler h.Shell.StatusText.TextChanged, Sub() statuses.Add(h.Shell.StatusText.Text)
+                Assert.True(h.Shell.MessageList.Visible)
+                h.ClickEdit()
+                h.Click("btnAddRow")
+                Assert.Equal({"Activity is required.", "Hours and Minutes must be more than zero."}, h.Shell.MessageList.Items.Cast(Of String)())
+                Harness.Answer(DialogResult.Yes, Sub() h.Click("btnRemoveRow"))
+                Assert.Empty(h.Shell.MessageList.Items)
+                h.Shell.MenuBar.Items("Save").PerformClick()
+                Assert.Equal({"Saving Time Study...", "Ready"}, statuses)
+            End Sub)
+    End Sub
+
 End Class

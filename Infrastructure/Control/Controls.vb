@@ -73,6 +73,24 @@ Namespace Infrastructure.Control
             End If
         End Sub
 
+        ''' <summary>
+        ''' A combo cell shows the display text of the item whose value it holds, which Mono's grid
+        ''' leaves undone.
+        ''' </summary>
+        Protected Overrides Sub OnCellFormatting(ByVal e As DataGridViewCellFormattingEventArgs)
+            MyBase.OnCellFormatting(e)
+            Dim column As DataGridViewComboBoxColumn = TryCast(Columns(e.ColumnIndex), DataGridViewComboBoxColumn)
+            If column Is Nothing OrElse TypeOf column.DataSource IsNot IList OrElse e.Value Is Nothing Then Return
+            For Each item As Object In DirectCast(column.DataSource, IList)
+                Dim properties As PropertyDescriptorCollection = TypeDescriptor.GetProperties(item)
+                If e.Value.Equals(properties(column.ValueMember).GetValue(item)) Then
+                    e.Value = properties(column.DisplayMember).GetValue(item)
+                    e.FormattingApplied = True
+                    Return
+                End If
+            Next
+        End Sub
+
         Public Sub SetGridStyle()
             For Each column As DataGridViewColumn In Columns
                 column.SortMode = DataGridViewColumnSortMode.NotSortable
@@ -90,7 +108,13 @@ Namespace Infrastructure.Control
             SetRowButtons()
         End Sub
 
+        ''' <summary>
+        ''' A row that no item backs, as while Mono's grid takes a removed row out, has nothing to
+        ''' edit.
+        ''' </summary>
         Protected Overrides Sub OnCellBeginEdit(ByVal e As DataGridViewCellCancelEventArgs)
+            e.Cancel = DataSource IsNot Nothing AndAlso Rows(e.RowIndex).DataBoundItem Is Nothing
+            If e.Cancel Then Return
             RowEditing = e.RowIndex
             MyBase.OnCellBeginEdit(e)
         End Sub
