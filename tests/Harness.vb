@@ -15,9 +15,27 @@ Public Class Harness
     Public Services As StandInServices
     Public Shell As ShellForm
 
-    Public Shared Sub Run(ByVal body As Action(Of Harness), Optional ByVal prepare As Action(Of HostData) = Nothing)
+    ''' <summary>
+    ''' Runs the action on a UI thread of its own and hands on what it throws.
+    ''' </summary>
+    Public Shared Sub OnUiThread(ByVal action As Action)
         Dim failure As Exception = Nothing
         Dim thread As New Threading.Thread(
+            Sub()
+                Try
+                    action()
+                Catch ex As Exception
+                    failure = ex
+                End Try
+            End Sub)
+        thread.SetApartmentState(Threading.ApartmentState.STA)
+        thread.Start()
+        thread.Join()
+        If failure IsNot Nothing Then ExceptionDispatchInfo.Capture(failure).Throw()
+    End Sub
+
+    Public Shared Sub Run(ByVal body As Action(Of Harness), Optional ByVal prepare As Action(Of HostData) = Nothing)
+        OnUiThread(
             Sub()
                 Dim h As New Harness
                 Try
@@ -39,16 +57,10 @@ Public Class Harness
                     h.Shell.Show()
                     Application.DoEvents()
                     body(h)
-                Catch ex As Exception
-                    failure = ex
                 Finally
                     If h.Shell IsNot Nothing Then h.Shell.Dispose()
                 End Try
             End Sub)
-        thread.SetApartmentState(Threading.ApartmentState.STA)
-        thread.Start()
-        thread.Join()
-        If failure IsNot Nothing Then ExceptionDispatchInfo.Capture(failure).Throw()
     End Sub
 
     Public ReadOnly Property View As OPStaffTimeStudyEntry
