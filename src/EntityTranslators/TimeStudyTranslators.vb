@@ -7,59 +7,66 @@ Imports TALMEBEX.TimeStudyEntry.Interface.BusinessEntities
 Namespace EntityTranslators
 
     ''' <summary>
-    ''' The audit fields both ways: going out, new and changed rows are stamped with the current
-    ''' staff ID and time; coming in, the modifying staff ID gives the user name.
+    ''' A translator of a stored row that carries its audit fields both ways: going out, new and
+    ''' changed rows are stamped with the current staff ID and time; coming in, the modifying staff
+    ''' ID gives the user name.
     ''' </summary>
-    Friend Module AuditFields
-        Public Sub CopyOut(ByVal value As cEntityBase, ByVal entity As BusinessObjectBase, ByVal stfpId As Guid)
+    Public MustInherit Class AuditedEntityTranslator(Of TBusinessEntity As cEntityBase, TServiceEntity As BusinessObjectBase)
+        Inherits EntityMapperTranslator(Of TBusinessEntity, TServiceEntity)
+        Private ReadOnly _stfpId As Guid
+        Private ReadOnly _userNames As Dictionary(Of Guid, String)
+
+        Protected Sub New(ByVal stfpId As Guid, ByVal userNames As Dictionary(Of Guid, String))
+            _stfpId = stfpId
+            _userNames = userNames
+        End Sub
+
+        Protected Sub CopyOut(ByVal value As TBusinessEntity, ByVal entity As TServiceEntity)
             entity.ID = value.ID
             entity.InsertStfpID = value.InsertStfpID
             entity.InsertDt = value.InsertDt
             entity.ModifyStfpID = value.ModifyStfpID
             entity.ModifyDt = value.ModifyDt
             If value.IsNew Then
-                entity.InsertStfpID = stfpId
+                entity.InsertStfpID = _stfpId
                 entity.InsertDt = Date.UtcNow
             End If
             If value.IsNew OrElse value.IsChanged Then
-                entity.ModifyStfpID = stfpId
+                entity.ModifyStfpID = _stfpId
                 entity.ModifyDt = Date.UtcNow
             End If
         End Sub
 
-        Public Sub CopyIn(ByVal entity As BusinessObjectBase, ByVal value As cEntityBase, ByVal userNames As Dictionary(Of Guid, String))
+        Protected Sub CopyIn(ByVal entity As TServiceEntity, ByVal value As TBusinessEntity)
             value.ID = entity.ID
             value.InsertStfpID = entity.InsertStfpID
             value.InsertDt = entity.InsertDt
             value.ModifyStfpID = entity.ModifyStfpID
             value.ModifyDt = entity.ModifyDt
-            If entity.ModifyStfpID.HasValue AndAlso userNames.ContainsKey(entity.ModifyStfpID.Value) Then
-                value.ModifiedUserName = userNames(entity.ModifyStfpID.Value)
+            If entity.ModifyStfpID.HasValue AndAlso _userNames.ContainsKey(entity.ModifyStfpID.Value) Then
+                value.ModifiedUserName = _userNames(entity.ModifyStfpID.Value)
             End If
             value.IsNew = False
             value.IsChanged = False
         End Sub
-    End Module
+    End Class
 
     Public Class TimeStudyActivityTranslator
-        Inherits EntityMapperTranslator(Of cTimeStudyActivity, TimeStudyActivityEntity)
-        Private ReadOnly _stfpId As Guid
-        Private ReadOnly _userNames As Dictionary(Of Guid, String)
+        Inherits AuditedEntityTranslator(Of cTimeStudyActivity, TimeStudyActivityEntity)
 
         Public Sub New(ByVal stfpId As Guid, ByVal userNames As Dictionary(Of Guid, String))
-            _stfpId = stfpId
-            _userNames = userNames
+            MyBase.New(stfpId, userNames)
         End Sub
 
         Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As cTimeStudyActivity) As TimeStudyActivityEntity
             Dim entity As New TimeStudyActivityEntity With {.TSS_ID = value.TSS_ID, .TSAT_ID = value.TSAT_ID, .HourNr = value.HourNr, .MinuteNr = value.MinuteNr}
-            CopyOut(value, entity, _stfpId)
+            CopyOut(value, entity)
             Return entity
         End Function
 
         Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As TimeStudyActivityEntity) As cTimeStudyActivity
             Dim activity As New cTimeStudyActivity With {.TSS_ID = value.TSS_ID, .TSAT_ID = value.TSAT_ID, .HourNr = value.HourNr, .MinuteNr = value.MinuteNr}
-            CopyIn(value, activity, _userNames)
+            CopyIn(value, activity)
             Return activity
         End Function
     End Class
@@ -69,18 +76,15 @@ Namespace EntityTranslators
     ''' activities go out so that the service removes them.
     ''' </summary>
     Public Class TimeStudyStaffTranslator
-        Inherits EntityMapperTranslator(Of cTimeStudyStaff, TimeStudyStaffEntity)
-        Private ReadOnly _stfpId As Guid
-        Private ReadOnly _userNames As Dictionary(Of Guid, String)
+        Inherits AuditedEntityTranslator(Of cTimeStudyStaff, TimeStudyStaffEntity)
 
         Public Sub New(ByVal stfpId As Guid, ByVal userNames As Dictionary(Of Guid, String))
-            _stfpId = stfpId
-            _userNames = userNames
+            MyBase.New(stfpId, userNames)
         End Sub
 
         Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As cTimeStudyStaff) As TimeStudyStaffEntity
             Dim entity As New TimeStudyStaffEntity With {.TS_ID = value.TS_ID, .Stfp_ID = value.Stfp_ID, .Cln_ID = value.Cln_ID, .TimeStudyDt = value.TimeStudyDt.Date, .ContactNr = value.ContactNr}
-            CopyOut(value, entity, _stfpId)
+            CopyOut(value, entity)
             entity.TimeStudyActivityList.AddRange(value.cTimeStudyActivityList.Select(Function(activity) service.Translate(Of TimeStudyActivityEntity)(activity)))
             entity.TimeStudyActivityDeletedList.AddRange(value.cTimeStudyActivityDeletedList.Select(Function(activity) service.Translate(Of TimeStudyActivityEntity)(activity)))
             Return entity
@@ -91,7 +95,7 @@ Namespace EntityTranslators
             For Each activity As TimeStudyActivityEntity In value.TimeStudyActivityList
                 day.cTimeStudyActivityList.Add(service.Translate(Of cTimeStudyActivity)(activity))
             Next
-            CopyIn(value, day, _userNames)
+            CopyIn(value, day)
             Return day
         End Function
     End Class
