@@ -54,17 +54,29 @@ Public Class JobTests
         Harness.Run(Sub(h) Assert.False(h.Ctl(Of ComboBox)("cboLocalAgency").Enabled), Sub(data) data.ConnectedNDT = True)
     End Sub
 
+    ''' <summary>
+    ''' The past period's deadline has passed: only a supervisor may still edit its days.
+    ''' </summary>
     <Fact>
-    Public Sub FilteringByPeriodLoadsItsDays()
-        Harness.Run(
+    Public Sub FilteringByPeriodLoadsItsDaysEditableAfterTheDeadlineOnlyBySupervisors()
+        Dim pastPeriod As Action(Of Harness) =
             Sub(h)
                 Harness.Choose(h.Ctl(Of ComboBox)("cboTimeStudyPeriod"), h.Services.Data.TimeStudies(1).TimeStudyPeriod)
-                Dim navigator As ComboBox = h.View.NavigatorControl.cboNavigator
-                Assert.Equal(31, navigator.Items.Count)
-                Assert.Equal(0, navigator.SelectedIndex)
-                Harness.Choose(navigator, h.Services.Data.TimeStudies(1).StartDt.AddDays(4).ToString("MM/dd/yyyy dddd"))
+                Harness.Choose(h.View.NavigatorControl.cboNavigator, h.Services.Data.TimeStudies(1).StartDt.AddDays(4).ToString("MM/dd/yyyy dddd"))
+            End Sub
+        Harness.Run(
+            Sub(h)
+                pastPeriod(h)
+                Assert.Equal(31, h.View.NavigatorControl.cboNavigator.Items.Count)
                 Assert.Equal("7 hr 30  min  ( 7.50 )", h.Label("lblAdministrationValue"))
+                Assert.True(h.Grid().Enabled)
             End Sub)
+        Harness.Run(
+            Sub(h)
+                pastPeriod(h)
+                Assert.False(h.Grid().Enabled)
+            End Sub,
+            Sub(data) data.Permissions.RemoveAll(Function(p) p.ViewName.EndsWith("Supervisor")))
     End Sub
 
     <Fact>
