@@ -645,6 +645,7 @@ Public Class OPStaffTimeStudyEntry
             If cboLocalAgency.Items.Count > 0 Then
                 cboLocalAgency.SelectedIndex = 0
             End If
+            LoadTimeStudy()
 
             bsActivity.Clear()
             bsActivity.DataSource = _presenter.FilteredTimeStudyActivityType(DirectCast(cboStaffPerson.SelectedValue, Guid))

@@ -37,6 +37,8 @@ Public Class JobTests
                 Harness.Choose(staff, "tlee")
                 Assert.Equal("02 - 01 - Harbor Clinic", h.Ctl(Of ComboBox)("cboLocalAgency").Text)
                 Assert.Equal(3, Harness.Member(Of BindingSource)(h.View, "bsActivity").Count)
+                Assert.Equal(h.Services.Data.TimeStudies(2).TimeStudyPeriod, h.Ctl(Of ComboBox)("cboTimeStudyPeriod").Text)
+                Assert.Equal(Date.Today.ToString("MM/dd/yyyy dddd"), h.View.NavigatorControl.cboNavigator.Text)
             End Sub)
         Harness.Run(Sub(h) Assert.False(h.Ctl(Of ComboBox)("cboStaffPerson").Enabled),
                     Sub(data) data.Permissions.RemoveAll(Function(p) p.ViewName.EndsWith("Supervisor")))
