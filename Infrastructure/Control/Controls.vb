@@ -49,9 +49,6 @@ Namespace Infrastructure.Control
         End Property
 
         ''' <summary>
-        ''' Columns do not sort, and hidden columns take no share of the fill width.
-        ''' </summary>
-        ''' <summary>
         ''' Binds the columns again when the bound list starts to hold another type of item, as a
         ''' child list does once its parent has a current row; Mono's grid keeps the first binding.
         ''' </summary>
@@ -91,6 +88,9 @@ Namespace Infrastructure.Control
             Next
         End Sub
 
+        ''' <summary>
+        ''' Columns do not sort, and hidden columns take no share of the fill width.
+        ''' </summary>
         Public Sub SetGridStyle()
             For Each column As DataGridViewColumn In Columns
                 column.SortMode = DataGridViewColumnSortMode.NotSortable
