@@ -129,6 +129,19 @@ Public Class Harness
         Return Ctl(Of DataGridView)("grdTimeStudyActivitiesGrid")
     End Function
 
+    ''' <summary>
+    ''' Chooses a text in a combo cell of the grid as a user does, in the cell's editor, and
+    ''' leaves the cell.
+    ''' </summary>
+    Public Sub Pick(ByVal row As Integer, ByVal column As String, ByVal text As String)
+        Grid().CurrentCell = Grid()(column, row)
+        Grid().BeginEdit(True)
+        Dim editor As ComboBox = DirectCast(Grid().EditingControl, ComboBox)
+        editor.SelectedIndex = editor.FindStringExact(text)
+        Grid().EndEdit()
+        Application.DoEvents()
+    End Sub
+
     Public Sub Click(ByVal buttonName As String)
         Ctl(Of Button)(buttonName).PerformClick()
         Application.DoEvents()

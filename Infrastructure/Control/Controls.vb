@@ -71,30 +71,40 @@ Namespace Infrastructure.Control
         End Sub
 
         ''' <summary>
-        ''' A combo cell shows the display text of the item whose value it holds, which Mono's grid
-        ''' leaves undone.
+        ''' A combo cell whose column lists the items of a data source shows the display text of
+        ''' the item whose value it holds; Mono's grid shows the value.
         ''' </summary>
         Protected Overrides Sub OnCellFormatting(ByVal e As DataGridViewCellFormattingEventArgs)
             MyBase.OnCellFormatting(e)
             Dim column As DataGridViewComboBoxColumn = TryCast(Columns(e.ColumnIndex), DataGridViewComboBoxColumn)
-            If column Is Nothing OrElse TypeOf column.DataSource IsNot IList OrElse e.Value Is Nothing Then Return
-            For Each item As Object In DirectCast(column.DataSource, IList)
-                Dim properties As PropertyDescriptorCollection = TypeDescriptor.GetProperties(item)
-                If e.Value.Equals(properties(column.ValueMember).GetValue(item)) Then
-                    e.Value = properties(column.DisplayMember).GetValue(item)
-                    e.FormattingApplied = True
-                    Return
-                End If
-            Next
+            If column IsNot Nothing AndAlso Lookup(column, column.ValueMember, e.Value, column.DisplayMember, e.Value) Then e.FormattingApplied = True
         End Sub
 
         ''' <summary>
-        ''' Columns do not sort, and hidden columns take no share of the fill width.
+        ''' Finds the item of the combo column's data source whose fromMember equals value and
+        ''' gives its toMember.
+        ''' </summary>
+        Friend Shared Function Lookup(ByVal column As DataGridViewComboBoxColumn, ByVal fromMember As String, ByVal value As Object, ByVal toMember As String, ByRef found As Object) As Boolean
+            If TypeOf column.DataSource IsNot IList OrElse value Is Nothing Then Return False
+            For Each item As Object In DirectCast(column.DataSource, IList)
+                Dim properties As PropertyDescriptorCollection = TypeDescriptor.GetProperties(item)
+                If value.Equals(properties(fromMember).GetValue(item)) Then
+                    found = properties(toMember).GetValue(item)
+                    Return True
+                End If
+            Next
+            Return False
+        End Function
+
+        ''' <summary>
+        ''' Columns do not sort, hidden columns take no share of the fill width, and combo columns
+        ''' parse an edited text to the value of its item.
         ''' </summary>
         Public Sub SetGridStyle()
             For Each column As DataGridViewColumn In Columns
                 column.SortMode = DataGridViewColumnSortMode.NotSortable
                 If Not column.Visible Then column.AutoSizeMode = DataGridViewAutoSizeColumnMode.None
+                If TypeOf column Is DataGridViewComboBoxColumn Then column.CellTemplate = New WICComboBoxCell
             Next
         End Sub
 
@@ -140,6 +150,21 @@ Namespace Infrastructure.Control
                 If rowButton IsNot Nothing Then rowButton.Enabled = Enabled AndAlso Not [ReadOnly]
             Next
         End Sub
+    End Class
+
+    ''' <summary>
+    ''' A combo cell that parses an edited text to the value of the item of its column's data
+    ''' source that shows that text; Mono's cell hands the text to the value type's converter.
+    ''' </summary>
+    Public Class WICComboBoxCell
+        Inherits DataGridViewComboBoxCell
+
+        Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As DataGridViewCellStyle, ByVal formattedValueTypeConverter As TypeConverter, ByVal valueTypeConverter As TypeConverter) As Object
+            Dim column As DataGridViewComboBoxColumn = DirectCast(OwningColumn, DataGridViewComboBoxColumn)
+            Dim value As Object = Nothing
+            If WICDataGridView.Lookup(column, column.DisplayMember, formattedValue, column.ValueMember, value) Then Return value
+            Return MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter)
+        End Function
     End Class
 
     ''' <summary>

@@ -63,10 +63,16 @@ Namespace Infrastructure.Layout
                 Return _bindingSource
             End Get
             Set(ByVal value As BindingSource)
-                If _bindingSource IsNot Nothing Then RemoveHandler _bindingSource.PositionChanged, AddressOf OnPositionChanged
+                If _bindingSource IsNot Nothing Then
+                    RemoveHandler _bindingSource.PositionChanged, AddressOf OnRowsChanged
+                    RemoveHandler _bindingSource.ListChanged, AddressOf OnRowsChanged
+                End If
                 _bindingSource = value
                 cboNavigator.DataSource = value
-                If value IsNot Nothing Then AddHandler value.PositionChanged, AddressOf OnPositionChanged
+                If value IsNot Nothing Then
+                    AddHandler value.PositionChanged, AddressOf OnRowsChanged
+                    AddHandler value.ListChanged, AddressOf OnRowsChanged
+                End If
                 ResetCurrent()
             End Set
         End Property
@@ -156,6 +162,7 @@ Namespace Infrastructure.Layout
         Public Sub ResetCurrent()
             Dim position As Integer = If(_bindingSource Is Nothing, -1, _bindingSource.Position)
             Dim count As Integer = If(_bindingSource Is Nothing, 0, _bindingSource.Count)
+            If position < cboNavigator.Items.Count AndAlso cboNavigator.SelectedIndex <> position Then cboNavigator.SelectedIndex = position
             cboNavigator.Enabled = _enableNavigation AndAlso count > 0
             btnFirst.Enabled = _enableNavigation AndAlso position > 0
             btnPrevious.Enabled = btnFirst.Enabled
@@ -163,7 +170,7 @@ Namespace Infrastructure.Layout
             btnLast.Enabled = btnNext.Enabled
         End Sub
 
-        Private Sub OnPositionChanged(ByVal sender As Object, ByVal e As EventArgs)
+        Private Sub OnRowsChanged(ByVal sender As Object, ByVal e As EventArgs)
             ResetCurrent()
         End Sub
     End Class
