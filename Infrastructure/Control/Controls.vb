@@ -153,11 +153,18 @@ Namespace Infrastructure.Control
     End Class
 
     ''' <summary>
-    ''' A combo cell that parses an edited text to the value of the item of its column's data
-    ''' source that shows that text; Mono's cell hands the text to the value type's converter.
+    ''' A combo cell whose editor starts on the item that the cell shows, and that parses an
+    ''' edited text to the value of the item of its column's data source that shows that text;
+    ''' Mono's cell starts on no item and hands the text to the value type's converter.
     ''' </summary>
     Public Class WICComboBoxCell
         Inherits DataGridViewComboBoxCell
+
+        Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
+            MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+            Dim editor As ComboBox = DirectCast(DataGridView.EditingControl, ComboBox)
+            If editor.SelectedIndex < 0 Then editor.SelectedIndex = editor.FindStringExact(CStr(initialFormattedValue))
+        End Sub
 
         Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As DataGridViewCellStyle, ByVal formattedValueTypeConverter As TypeConverter, ByVal valueTypeConverter As TypeConverter) As Object
             Dim column As DataGridViewComboBoxColumn = DirectCast(OwningColumn, DataGridViewComboBoxColumn)
