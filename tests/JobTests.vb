@@ -140,6 +140,8 @@ Public Class JobTests
                 Assert.Equal("Staff meeting", activity.FormattedValue)
                 Assert.Equal("Staff meetings and trainings", activity.ToolTipText)
                 Assert.True(h.View.NavigatorControl.EnableNavigation)
+                h.Grid().CurrentCell = h.Grid()("colHours", 0)
+                Assert.Equal("7", h.Grid().EditingControl.Text)
                 h.Click("btnAddRow")
                 h.Pick(1, "colActivity", "Nutrition class")
                 h.Pick(1, "colHours", "20")
