@@ -38,7 +38,6 @@ Namespace Infrastructure.Interface
         ''' The shell shows the task while it is registered; choosing it runs Save.
         ''' </summary>
         Protected Sub AddSaveTask(ByVal name As String, ByVal text As String)
-            RemoveSaveTask()
             _saveTask = New ToolStripMenuItem(text) With {.Name = name}
             AddHandler _saveTask.Click, Sub(sender, e) Save()
             RaiseEvent TaskAdded(Me, New EventArgs(Of ToolStripItem)(_saveTask))
