@@ -21,6 +21,7 @@ Namespace Infrastructure.Control
         Inherits DataGridView
         Private _addRowButton, _removeRowButton As Button
         Private _boundItemType As Type
+        Private _manager As CurrencyManager
 
         ''' <summary>
         ''' The row whose cell edit began last, or -1.
@@ -59,7 +60,29 @@ Namespace Infrastructure.Control
                 AddHandler source.ListChanged, AddressOf OnSourceListChanged
             End If
             _boundItemType = ListBindingHelper.GetListItemType(DataSource, DataMember)
+            FollowManager()
             MyBase.OnDataSourceChanged(e)
+        End Sub
+
+        Protected Overrides Sub OnBindingContextChanged(ByVal e As EventArgs)
+            MyBase.OnBindingContextChanged(e)
+            FollowManager()
+        End Sub
+
+        ''' <summary>
+        ''' Mono's BindingSource tells of a new list's metadata before its reset, and Mono's grid
+        ''' then rebuilds its rows on the position its manager held in the old list, which may lie
+        ''' past the new one; the manager first brings its position into the list, so the grid's
+        ''' current row follows the list.
+        ''' </summary>
+        Private Sub FollowManager()
+            If _manager IsNot Nothing Then RemoveHandler _manager.MetaDataChanged, AddressOf OnManagerMetaDataChanged
+            _manager = If(DataSource Is Nothing OrElse BindingContext Is Nothing, Nothing, TryCast(BindingContext(DataSource, DataMember), CurrencyManager))
+            If _manager IsNot Nothing Then AddHandler _manager.MetaDataChanged, AddressOf OnManagerMetaDataChanged
+        End Sub
+
+        Private Sub OnManagerMetaDataChanged(ByVal sender As Object, ByVal e As EventArgs)
+            If _manager.Position >= _manager.Count Then _manager.Refresh()
         End Sub
 
         Private Sub OnSourceListChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs)
