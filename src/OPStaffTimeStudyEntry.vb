@@ -154,7 +154,7 @@ Public Class OPStaffTimeStudyEntry
         LoadStaffPerson()
 
         bsActivity.Clear()
-        bsActivity.DataSource = _presenter.FilteredTimeStudyActivityType(DirectCast(cboStaffPerson.SelectedValue, Guid))
+        bsActivity.DataSource = _presenter.FilteredTimeStudyActivityType(CType(cboStaffPerson.SelectedValue, Guid))
         bsActivity.ResetBindings(False)
         LoadLocalAgencyClinic()
 
@@ -362,7 +362,7 @@ Public Class OPStaffTimeStudyEntry
 
 
         Dim mytable As New Hashtable
-        myforeignKeyValue = DirectCast(cboStaffPerson.SelectedValue, Guid)
+        myforeignKeyValue = CType(cboStaffPerson.SelectedValue, Guid)
         mytable.Add("Stfp_ID", myforeignKeyValue)
         If Not bsTimeStudyStaff Is Nothing And bsTimeStudyStaff.Count > 0 Then
             Dim tmpTimeStudyDt As DateTimeOffset = DirectCast(bsTimeStudyStaff.Current, cTimeStudyStaff).TimeStudyDt

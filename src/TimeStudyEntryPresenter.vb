@@ -148,7 +148,7 @@ Public Class TimeStudyEntryPresenter
         If staffPerson Is Nothing = False Then
             ' The agency list is loaded once and shared with Users. Full view access loads all
             ' agencies. An Execute view level with full update access loads only the user's own
-            ' agencies. Other level combinations load nothing.
+            ' agencies. Other level combinations load no agency, so no clinic is offered.
             If _agencyList Is Nothing Then
                 Select Case GetViewLevel("Time Study Entry")
                     Case EnumSecurityLevel.FullAccess
@@ -164,6 +164,7 @@ Public Class TimeStudyEntryPresenter
                             Case EnumSecurityLevel.Execute
                         End Select
                 End Select
+                If _agencyList Is Nothing Then _agencyList = New ClientList(Of cLocalAgency)
             End If
             For Each Agency As cLocalAgency In _agencyList
                 ' Only agencies with at least one time study contribute clinics. TimeStudyList
@@ -242,6 +243,7 @@ Public Class TimeStudyEntryPresenter
                             Case EnumSecurityLevel.Execute
                         End Select
                 End Select
+                If _agencyList Is Nothing Then _agencyList = New ClientList(Of cLocalAgency)
             End If
             Dim staffPersonList As ClientList(Of UserController.Interface.BusinessEntities.cStaffPerson) = _userService.GetAllUsers
             For Each Agency As cLocalAgency In _agencyList
@@ -512,7 +514,7 @@ Public Class TimeStudyEntryPresenter
             For nindex = 0 To Data.cFilteredTimeStudyStaffList.Count - 1
                 ' Keys are date-only values, so they can match the nEndDate.Date lookups below. If
                 ' two records fall on the same day, the later one replaces the earlier.
-                Dim nstudydate As Date = CDate(Format(Data.cFilteredTimeStudyStaffList(nindex).TimeStudyDt.Date, "MM/dd/yyyy"))
+                Dim nstudydate As Date = Data.cFilteredTimeStudyStaffList(nindex).TimeStudyDt.Date
                 ' The filter matched on TS_ID, so this is the same value as the parameter. It
                 ' becomes the TS_ID of every row created below.
                 TS_ID = Data.cFilteredTimeStudyStaffList(nindex).TS_ID
@@ -536,7 +538,7 @@ Public Class TimeStudyEntryPresenter
                     ' up in the filtered list on the next call.
                     _TimeStudyStaffDataSetEntity.cTimeStudyStaffList.Add(addTimeStudyStaff)
                 End If
-                nEndDate = CDate(Format(nEndDate.AddDays(-1), "MM/dd/yyyy"))
+                nEndDate = nEndDate.AddDays(-1)
             Next
         End If
 
@@ -632,7 +634,6 @@ Public Class TimeStudyEntryPresenter
         Return save_Success
     End Function
 
-    <EventSubscription("Close", Thread:=ThreadOption.UserInterface)> _
     Protected Function CheckAndSave() As Boolean
         Me.View.SetFocus()
         Dim existChanged As Boolean

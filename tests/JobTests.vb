@@ -21,6 +21,12 @@ Public Class JobTests
                 Assert.True(h.Ctl(Of TextBox)("txtNonScheduledContacts").ReadOnly)
                 Assert.Equal("0 hr 00  min  ( 0.00 )", h.Label("lblTotalHoursForDayValue"))
             End Sub)
+        Harness.Run(
+            Sub(h)
+                Assert.Equal("Ready", h.Shell.StatusText.Text)
+                Assert.Equal(0, h.Ctl(Of ComboBox)("cboStaffPerson").Items.Count)
+            End Sub,
+            Sub(data) data.Permissions(0).ViewLevel = Infrastructure.Interface.Level.ReadOnly)
     End Sub
 
     <Fact>
