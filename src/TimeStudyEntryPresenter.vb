@@ -402,37 +402,36 @@ Public Class TimeStudyEntryPresenter
     End Sub
 
     Public Function CreateTimeStudyActivity(ByVal TSS_ID As Guid) As cTimeStudyActivity
-        Dim booktimeStudyActivity As New cTimeStudyActivity(TSS_ID)
-        Return booktimeStudyActivity
+        Return New cTimeStudyActivity(TSS_ID)
     End Function
 
     Private Sub InitializeData()
         ' Totals are added with += onto each activity's own fields. Run this only on freshly
         ' translated data, or the totals double. OnViewReady and Save both translate again before
         ' calling it.
-        Dim timeStudyActivities As ClientList(Of OperationController.Interface.BusinessEntities.cTimeStudyActivityTypeReadOnly) = Me.TimeStudyActivityTypes
-        For Each TimeStudyEntry As cTimeStudyStaff In _TimeStudyStaffDataSetEntity.cTimeStudyStaffList
-            For Each timeStudyActivity As cTimeStudyActivity In TimeStudyEntry.cTimeStudyActivityList
+        Dim activityTypes As ClientList(Of OperationController.Interface.BusinessEntities.cTimeStudyActivityTypeReadOnly) = Me.TimeStudyActivityTypes
+        For Each timeStudyStaff As cTimeStudyStaff In _TimeStudyStaffDataSetEntity.cTimeStudyStaffList
+            For Each timeStudyActivity As cTimeStudyActivity In timeStudyStaff.cTimeStudyActivityList
                 Dim findFields As New Hashtable
                 findFields.Add("ID", timeStudyActivity.TSAT_ID)
-                Dim matchingActivityTypes As ClientList(Of OperationController.Interface.BusinessEntities.cTimeStudyActivityTypeReadOnly) = timeStudyActivities.FindIntheList(findFields)
+                Dim matchingActivityTypes As ClientList(Of OperationController.Interface.BusinessEntities.cTimeStudyActivityTypeReadOnly) = activityTypes.FindIntheList(findFields)
                 ' An activity with no matching type gets no short description and no totals.
                 If matchingActivityTypes Is Nothing = False AndAlso matchingActivityTypes.Count > 0 Then
                     timeStudyActivity.ShortDescription = matchingActivityTypes.Item(0).ShortDescription
                     ' Only AD, BF, CS and NE feed a category bucket. Any other code still counts
                     ' toward the total. Minutes are not carried into hours here, so 90 minutes
                     ' stays 90 in the minute fields.
-                    Dim timeStudyActivityTypeCd As String = Trim(matchingActivityTypes.Item(0).CostCategoryCd.ToUpper)
-                    If timeStudyActivityTypeCd = "AD" Then
+                    Dim costCategoryCd As String = Trim(matchingActivityTypes.Item(0).CostCategoryCd.ToUpper)
+                    If costCategoryCd = "AD" Then
                         timeStudyActivity.AdminHours += timeStudyActivity.HourNr
                         timeStudyActivity.AdminMinutes += timeStudyActivity.MinuteNr
-                    ElseIf timeStudyActivityTypeCd = "BF" Then
+                    ElseIf costCategoryCd = "BF" Then
                         timeStudyActivity.BrestFeedingHours += timeStudyActivity.HourNr
                         timeStudyActivity.BrestFeedingMinutes += timeStudyActivity.MinuteNr
-                    ElseIf timeStudyActivityTypeCd = "CS" Then
+                    ElseIf costCategoryCd = "CS" Then
                         timeStudyActivity.CSHours += timeStudyActivity.HourNr
                         timeStudyActivity.CSMinutes += timeStudyActivity.MinuteNr
-                    ElseIf timeStudyActivityTypeCd = "NE" Then
+                    ElseIf costCategoryCd = "NE" Then
                         timeStudyActivity.NutritionHours += timeStudyActivity.HourNr
                         timeStudyActivity.NutritionMinues += timeStudyActivity.MinuteNr
                     End If
@@ -440,7 +439,7 @@ Public Class TimeStudyEntryPresenter
                     timeStudyActivity.TotalMinutes += timeStudyActivity.MinuteNr
                 End If
             Next
-            TimeStudyEntry.cTimeStudyActivityList.SortList("ShortDescription", System.ComponentModel.ListSortDirection.Ascending)
+            timeStudyStaff.cTimeStudyActivityList.SortList("ShortDescription", System.ComponentModel.ListSortDirection.Ascending)
         Next
     End Sub
 
@@ -451,18 +450,16 @@ Public Class TimeStudyEntryPresenter
     ''' </summary>
     Private Function RegisterEntityTranslators() As List(Of IEntityTranslator)
         Dim currentStfpID As Guid = Me.StfpID
-        Dim SessionID As Guid = Me.SessionID
-        Dim _userNames As Dictionary(Of Guid, String) = Me.UserNames
         Dim translators As New List(Of IEntityTranslator)
         With Me._translator
             Dim translator As IEntityTranslator
-            translator = New TimeStudyActivityTranslator(currentStfpID, _userNames)
+            translator = New TimeStudyActivityTranslator(currentStfpID, Me.UserNames)
             translators.Add(translator)
             .RegisterEntityTranslator(translator)
-            translator = New TimeStudyStaffTranslator(currentStfpID, _userNames)
+            translator = New TimeStudyStaffTranslator(currentStfpID, Me.UserNames)
             translators.Add(translator)
             .RegisterEntityTranslator(translator)
-            translator = New TimeStudyStaffDatasetTranslator(SessionID)
+            translator = New TimeStudyStaffDatasetTranslator(Me.SessionID)
             translators.Add(translator)
             .RegisterEntityTranslator(translator)
         End With
@@ -471,7 +468,6 @@ Public Class TimeStudyEntryPresenter
     Private Sub RemoveEntityTranslators(ByVal translators As List(Of IEntityTranslator))
         For Each translator As IEntityTranslator In translators
             _translator.RemoveEntityTranslator(translator)
-            translator = Nothing
         Next
     End Sub
     ''' <summary>
@@ -525,12 +521,10 @@ Public Class TimeStudyEntryPresenter
                 createDic.Add(nstudydate, TS_ID)
             Next
             Dim nDateDiff As Integer
-            Dim timediff As New TimeSpan
             ' The walk runs backwards from the end date to the start date, both included. For
             ' example, a study from the 1st to the 5th gives nDateDiff = 4, which is five passes
             ' over the 5th, 4th, 3rd, 2nd and 1st.
-            timediff = nEndDate.Subtract(nStartDate)
-            nDateDiff = timediff.Days
+            nDateDiff = nEndDate.Subtract(nStartDate).Days
             For nindex = 0 To nDateDiff
                 If createDic.ContainsKey(nEndDate.Date) = False Then
                     Dim addTimeStudyStaff As New cTimeStudyStaff(TS_ID, stfp_ID, ClnId, nEndDate, TimeStudyStatus)
@@ -557,13 +551,12 @@ Public Class TimeStudyEntryPresenter
     Public Function GetDeleteConfirmation(ByVal typeDisplayName As System.String) As System.Boolean
         Dim errorController As ErrorMessageController.Interface.Services.IErrorMessageService
         errorController = Me.WorkItem.Services.Get(Of ErrorMessageController.Interface.Services.IErrorMessageService)()
-        Dim ErrorMessages As cErrorMessage = errorController.GetErrorMessage(9040)
+        Dim errorMessage As cErrorMessage = errorController.GetErrorMessage(9040)
         ' Message 9040 gets typeDisplayName put into its {0} placeholder. Only Yes confirms the
         ' delete.
-        ErrorMessages.PublicErrorDc = String.Format(ErrorMessages.PublicErrorDc, typeDisplayName)
-        Dim strMessage As String = ErrorMessages.PublicErrorDc
+        errorMessage.PublicErrorDc = String.Format(errorMessage.PublicErrorDc, typeDisplayName)
         Dim retVal As System.Windows.Forms.DialogResult
-        retVal = System.Windows.Forms.MessageBox.Show(strMessage, "Delete Confirmation", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+        retVal = System.Windows.Forms.MessageBox.Show(errorMessage.PublicErrorDc, "Delete Confirmation", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
         Return retVal.Equals(System.Windows.Forms.DialogResult.Yes)
     End Function
     ''' <summary>
@@ -592,11 +585,11 @@ Public Class TimeStudyEntryPresenter
         ' WICValidationResult. Anything else throws here.
         For Each result As Microsoft.Practices.EnterpriseLibrary.Validation.ValidationResult In valResults
             Dim val As WICValidationResult = CType(result, WICValidationResult)
-            Dim errorMessages As cErrorMessage = controller.GetErrorMessage(Convert.ToInt32(val.Message))
+            Dim errorMessage As cErrorMessage = controller.GetErrorMessage(Convert.ToInt32(val.Message))
             ' The result's Parameters fill the placeholders of the stored message text.
-            errorMessages.PublicErrorDc = String.Format(errorMessages.PublicErrorDc, val.Parameters)
-            _strErrorMsg.Append(errorMessages.PublicErrorDc & vbCrLf)
-            errorMessagesCollections.Add(errorMessages)
+            errorMessage.PublicErrorDc = String.Format(errorMessage.PublicErrorDc, val.Parameters)
+            _strErrorMsg.Append(errorMessage.PublicErrorDc & vbCrLf)
+            errorMessagesCollections.Add(errorMessage)
         Next
         ' Sent even when empty, so an earlier error display is cleared.
         RaiseEvent SendMessages(Me, New EventArgs(Of ClientList(Of cErrorMessage))(errorMessagesCollections))
@@ -637,31 +630,31 @@ Public Class TimeStudyEntryPresenter
     Protected Function CheckAndSave() As Boolean
         Me.View.SetFocus()
         Dim existChanged As Boolean
-        Dim care_Success As Boolean = True
+        Dim canClose As Boolean = True
         existChanged = False
         ' With no changes, close proceeds without asking.
         existChanged = Data.CheckForModified
         If existChanged = True Then
             Dim retVal As System.Windows.Forms.DialogResult
-            Dim cErrorMessages As cErrorMessage
+            Dim errorMessage As cErrorMessage
             Dim errorController As IErrorMessageService
             errorController = Me.WorkItem.Services.Get(Of ErrorMessageController.Interface.Services.IErrorMessageService)(True)
-            cErrorMessages = errorController.GetErrorMessage(9041)
-            retVal = MessageBox.Show(cErrorMessages.PublicErrorDc, "Save Confirmation", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
+            errorMessage = errorController.GetErrorMessage(9041)
+            retVal = MessageBox.Show(errorMessage.PublicErrorDc, "Save Confirmation", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
             ' Yes closes only if Save succeeds. No closes and drops the changes. Cancel returns
             ' False so the view stays open.
             Select Case retVal
                 Case System.Windows.Forms.DialogResult.Yes
-                    care_Success = Save()
+                    canClose = Save()
                 Case System.Windows.Forms.DialogResult.No
-                    care_Success = True
+                    canClose = True
                 Case System.Windows.Forms.DialogResult.Cancel
-                    care_Success = False
+                    canClose = False
             End Select
         Else
-            care_Success = True
+            canClose = True
         End If
-        Return care_Success
+        Return canClose
 
     End Function
 
