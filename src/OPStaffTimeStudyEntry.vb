@@ -146,7 +146,6 @@ Public Class OPStaffTimeStudyEntry
         Else
             _cboUserSecurityEnabledStatus = True
         End If
-        Dim _canEdit As Boolean = False
 
 
         ' Order matters: activity types and clinics read the selected staff person, periods read
@@ -287,14 +286,12 @@ Public Class OPStaffTimeStudyEntry
     ''' </summary>
     Private Sub SetCurrentTimePeriod()
 
-        Dim CurrentCboTimeStudyPeriod As Integer = 0
         If cboLocalAgency.SelectedIndex >= 0 Then
             For Each t As cTimeStudyReadOnly In _presenter(_localAgencyList(cboLocalAgency.SelectedIndex).LA_ID)
                 If t.StartDt.Date <= Date.Today AndAlso t.EndDt.Date >= Date.Today Then
                     cboTimeStudyPeriod.SelectedValue = t.ID
                     Exit For
                 End If
-                CurrentCboTimeStudyPeriod += 1
             Next
         End If
         MakeReadOnly(True)
@@ -312,8 +309,7 @@ Public Class OPStaffTimeStudyEntry
         End If
         Dim CurrentCboNavigator As Integer = 0
         For Each t As cTimeStudyStaff In _presenter.Data.cFilteredTimeStudyStaffList
-            Dim date1 As DateTimeOffset = t.TimeStudyDt
-            If date1.Date = Date.Today Then
+            If t.TimeStudyDt.Date = Date.Today Then
                 If baseNavigatorUserControl.cboNavigator.SelectedIndex > -1 Then
                     baseNavigatorUserControl.cboNavigator.SelectedIndex = CurrentCboNavigator
                 End If
@@ -343,7 +339,6 @@ Public Class OPStaffTimeStudyEntry
     ''' summed.
     ''' </summary>
     Private Sub CalculateCategoryTotals()
-        Dim iid As Integer = 0
         Dim clientServicesHr As Double = 0
         Dim clientServicesMin As Double = 0
         Dim nutritionEducationHr As Double = 0
@@ -365,8 +360,7 @@ Public Class OPStaffTimeStudyEntry
         myforeignKeyValue = CType(cboStaffPerson.SelectedValue, Guid)
         mytable.Add("Stfp_ID", myforeignKeyValue)
         If Not bsTimeStudyStaff Is Nothing And bsTimeStudyStaff.Count > 0 Then
-            Dim tmpTimeStudyDt As DateTimeOffset = DirectCast(bsTimeStudyStaff.Current, cTimeStudyStaff).TimeStudyDt
-            mytable.Add("TimeStudyDt", tmpTimeStudyDt)
+            mytable.Add("TimeStudyDt", DirectCast(bsTimeStudyStaff.Current, cTimeStudyStaff).TimeStudyDt)
 
         End If
         Dim templist As New ClientList(Of cTimeStudyStaff)
@@ -375,20 +369,20 @@ Public Class OPStaffTimeStudyEntry
         If Not tstimeStudyActivityTypeList Is Nothing Then
             For Each item As cTimeStudyStaff In templist
 
-                'calulate hours and minutes
+                'calculate hours and minutes
                 For Each tsa As cTimeStudyActivity In item.cTimeStudyActivityList
 
-                    Dim myctr_loc As New ClientList(Of cTimeStudyActivityTypeReadOnly)
+                    Dim matchingActivityTypes As New ClientList(Of cTimeStudyActivityTypeReadOnly)
                     Dim mytable_loc As New Hashtable
                     mytable_loc.Add("ID", tsa.TSAT_ID)
-                    tstimeStudyActivityTypeList.FindIntheList(mytable_loc, myctr_loc)
+                    tstimeStudyActivityTypeList.FindIntheList(mytable_loc, matchingActivityTypes)
 
                     ' An activity whose type is not found, or whose type has no CostCategoryCd,
                     ' adds to no total. A code other than AD, BF, CS or NE still adds to the day
                     ' total but to no category.
-                    If myctr_loc.Count > 0 Then
-                        If Not myctr_loc(0).CostCategoryCd Is Nothing Then
-                            Select Case Trim(myctr_loc(0).CostCategoryCd.ToUpper)
+                    If matchingActivityTypes.Count > 0 Then
+                        If Not matchingActivityTypes(0).CostCategoryCd Is Nothing Then
+                            Select Case Trim(matchingActivityTypes(0).CostCategoryCd.ToUpper)
 
                                 Case "AD"
                                     AdministrationHr += tsa.HourNr
@@ -446,7 +440,7 @@ Public Class OPStaffTimeStudyEntry
             If ts.Days > 1 Then
                 strDays = ts.Days.ToString & " Days "
             End If
-            Return strDays & ts.Hours.ToString & " hr " & Format(ts.Minutes, "00").ToString & "  min  ( " & Format(ts.TotalHours, "0.00").ToString & " )"
+            Return strDays & ts.Hours.ToString & " hr " & Format(ts.Minutes, "00") & "  min  ( " & Format(ts.TotalHours, "0.00") & " )"
         End If
         ' Zero or negative input always gives this fixed text.
         Return "0 hr 00  min  ( 0.00 )"
@@ -478,7 +472,7 @@ Public Class OPStaffTimeStudyEntry
     ''' navigation stays off.
     ''' </summary>
     Private Sub LoadTimeStudyDates()
-        Dim _stfp_id, _ts_id, agencyClinicid As Guid
+        Dim _stfp_id, _ts_id As Guid
         If _presenter.Data.cFilteredTimeStudyStaffList.Count > 0 Then
             _presenter.Data.cFilteredTimeStudyStaffList.Clear()
         End If
@@ -554,8 +548,7 @@ Public Class OPStaffTimeStudyEntry
         Dim newModDate As Date = Date.MinValue
         Dim newModUser As String = String.Empty
         Dim newModDate_str As String = String.Empty
-        Dim timeStudyStaff As New cTimeStudyStaff
-        timeStudyStaff = DirectCast(bsTimeStudyStaff.Current, cTimeStudyStaff)
+        Dim timeStudyStaff As cTimeStudyStaff = DirectCast(bsTimeStudyStaff.Current, cTimeStudyStaff)
 
         If Not timeStudyStaff Is Nothing AndAlso (bsTimeStudyActivity.Count > 0 Or timeStudyStaff.ContactNr.HasValue) Then
 
@@ -662,10 +655,10 @@ Public Class OPStaffTimeStudyEntry
 
     Private Sub cboLocalAgency_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboLocalAgency.SelectionChangeCommitted
 
-        Dim _ts_ln As Guid
-        _ts_ln = DirectCast(cboLocalAgency.SelectedValue, Guid)
+        Dim _cln_id As Guid
+        _cln_id = DirectCast(cboLocalAgency.SelectedValue, Guid)
         ' An empty clinic key does nothing.
-        If _ts_ln <> System.Guid.Empty Then
+        If _cln_id <> System.Guid.Empty Then
             LoadTimeStudy()
             If bsTimeStudy.List.Count > 0 Then
                 cboTimeStudyPeriod.SelectedIndex = 0
@@ -686,16 +679,16 @@ Public Class OPStaffTimeStudyEntry
     End Sub
 
     Private Sub grdTimeStudyActivitiesGrid_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdTimeStudyActivitiesGrid.CellEndEdit
-        If e.ColumnIndex = 0 Then
+        If e.ColumnIndex = colActivity.Index Then
         End If
 
     End Sub
 
     ''' <summary>
-    ''' Column 0 shows the long description of the activity type as a tooltip.
+    ''' The activity column shows the long description of the activity type as a tooltip.
     ''' </summary>
     Private Sub grdTimeStudyActivitiesGrid_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles grdTimeStudyActivitiesGrid.CellFormatting
-        If e.ColumnIndex = 0 AndAlso Not bsTimeStudyActivity Is Nothing Then
+        If e.ColumnIndex = colActivity.Index AndAlso Not bsTimeStudyActivity Is Nothing Then
             If Not e.Value Is Nothing AndAlso Not e.Value.Equals(String.Empty) Then
                 If Not bsTimeStudyActivity.DataSource Is Nothing AndAlso Not bsTimeStudyActivity.List(e.RowIndex) Is Nothing Then
                     Dim cell As DataGridViewCell = grdTimeStudyActivitiesGrid.Rows(e.RowIndex).Cells(e.ColumnIndex)
@@ -734,18 +727,18 @@ Public Class OPStaffTimeStudyEntry
             Dim tempID As Guid = DirectCast(grdTimeStudyActivitiesGrid.CurrentCell.Value, Guid)
 
             cbo.DataSource = bsActivity
-            Dim thisTimeStudyActivity As cTimeStudyActivityTypeReadOnly = Nothing
+            Dim thisActivityType As cTimeStudyActivityTypeReadOnly = Nothing
             Dim controlrow As Integer = 0
 
             For Each tstat As cTimeStudyActivityTypeReadOnly In cbo.Items
                 If tstat.ID.Equals(tempID) Then
-                    thisTimeStudyActivity = tstat
+                    thisActivityType = tstat
 
                     Exit For
                 End If
                 controlrow += 1
             Next
-            If Not thisTimeStudyActivity Is Nothing Then
+            If Not thisActivityType Is Nothing Then
 
                 cbo.SelectedIndex = controlrow
             Else
