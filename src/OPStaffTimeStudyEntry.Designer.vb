@@ -42,7 +42,7 @@ Partial Class OPStaffTimeStudyEntry
         Me.lblTotalHoursForDayValue = New System.Windows.Forms.Label
         Me.lblClientServicesValue = New System.Windows.Forms.Label
         Me.lblLocalAgencyValue = New System.Windows.Forms.Label
-        Me.lblStaffType = New System.Windows.Forms.Label
+        Me.lblLocalAgency = New System.Windows.Forms.Label
         Me.lblStaffPerson = New System.Windows.Forms.Label
         Me.lblDeadlineForSubmissionValue = New System.Windows.Forms.Label
         Me.lblDeadlineForSubmission = New System.Windows.Forms.Label
@@ -259,17 +259,17 @@ Partial Class OPStaffTimeStudyEntry
         Me.lblLocalAgencyValue.TabIndex = 108
         Me.lblLocalAgencyValue.UseMnemonic = False
         '
-        'lblStaffType
+        'lblLocalAgency
         '
-        Me.lblStaffType.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.lblStaffType.Location = New System.Drawing.Point(125, 53)
-        Me.lblStaffType.Name = "lblStaffType"
-        Me.extBase.SetRequired(Me.lblStaffType, False)
-        Me.lblStaffType.Size = New System.Drawing.Size(152, 13)
-        Me.lblStaffType.TabIndex = 107
-        Me.lblStaffType.Text = "Filter By Local Agency/Clinic"
-        Me.lblStaffType.TextAlign = System.Drawing.ContentAlignment.MiddleRight
-        Me.lblStaffType.UseMnemonic = False
+        Me.lblLocalAgency.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.lblLocalAgency.Location = New System.Drawing.Point(125, 53)
+        Me.lblLocalAgency.Name = "lblLocalAgency"
+        Me.extBase.SetRequired(Me.lblLocalAgency, False)
+        Me.lblLocalAgency.Size = New System.Drawing.Size(152, 13)
+        Me.lblLocalAgency.TabIndex = 107
+        Me.lblLocalAgency.Text = "Filter By Local Agency/Clinic"
+        Me.lblLocalAgency.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.lblLocalAgency.UseMnemonic = False
         '
         'lblStaffPerson
         '
@@ -636,7 +636,7 @@ Partial Class OPStaffTimeStudyEntry
         Me.Controls.Add(Me.cboTimeStudyPeriod)
         Me.Controls.Add(Me.lblTimeStudyPeriod)
         Me.Controls.Add(Me.lblLocalAgencyValue)
-        Me.Controls.Add(Me.lblStaffType)
+        Me.Controls.Add(Me.lblLocalAgency)
         Me.Controls.Add(Me.cboStaffPerson)
         Me.Controls.Add(Me.lblStaffPerson)
         Me.Controls.Add(Me.lblClientServicesValue)
@@ -679,7 +679,7 @@ Partial Class OPStaffTimeStudyEntry
         Me.Controls.SetChildIndex(Me.lblClientServicesValue, 0)
         Me.Controls.SetChildIndex(Me.lblStaffPerson, 0)
         Me.Controls.SetChildIndex(Me.cboStaffPerson, 0)
-        Me.Controls.SetChildIndex(Me.lblStaffType, 0)
+        Me.Controls.SetChildIndex(Me.lblLocalAgency, 0)
         Me.Controls.SetChildIndex(Me.lblLocalAgencyValue, 0)
         Me.Controls.SetChildIndex(Me.lblTimeStudyPeriod, 0)
         Me.Controls.SetChildIndex(Me.cboTimeStudyPeriod, 0)
@@ -714,7 +714,7 @@ Partial Class OPStaffTimeStudyEntry
     Friend WithEvents lblTotalHoursForDayValue As System.Windows.Forms.Label
     Friend WithEvents lblClientServicesValue As System.Windows.Forms.Label
     Friend WithEvents lblLocalAgencyValue As System.Windows.Forms.Label
-    Friend WithEvents lblStaffType As System.Windows.Forms.Label
+    Friend WithEvents lblLocalAgency As System.Windows.Forms.Label
     Friend WithEvents cboStaffPerson As TALMEBEX.Infrastructure.Control.WICComboBox
     Friend WithEvents lblStaffPerson As System.Windows.Forms.Label
     Friend WithEvents lblDeadlineForSubmissionValue As System.Windows.Forms.Label
