@@ -1,5 +1,5 @@
 ''' <summary>
-''' Contract for time study entry screens; no member returns a value.
+''' The time study entry screen as its presenter drives it.
 ''' </summary>
 Public Interface ITimeStudyEntry
 
@@ -7,7 +7,7 @@ Public Interface ITimeStudyEntry
     Sub BindData()
     Sub SetFocus()
     ''' <summary>
-    ''' One member switches both ways, chosen by value.
+    ''' True makes the screen read-only; False lets it be edited.
     ''' </summary>
     Sub MakeReadOnly(ByVal value As Boolean)
     Sub refreshBindata()
