@@ -1,9 +1,9 @@
 Imports TALMEBEX.Host
 
 ''' <summary>
-''' One test a job of the screen, through the view and presenter as the stand-in shell joins them.
+''' What a user does on the screen, through the view and presenter as the stand-in shell joins them.
 ''' </summary>
-Public Class JobTests
+Public Class ScreenTests
 
     <Fact>
     Public Sub OpeningShowsTodayReadOnlyWithSaveTask()
