@@ -103,6 +103,10 @@ Public Class ScreenTests
                 Assert.Equal("jsmith", h.Label("lblModifiedUser"))
                 Assert.NotEqual("", h.Label("lblmodifiedDate"))
                 Assert.True(h.Grid().Enabled)
+                Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+                GetType(Control).GetMethod("OnKeyDown", flags).Invoke(h.Grid(), {New KeyEventArgs(Keys.End)})
+                Assert.True(h.Grid().CurrentCell.Visible)
+                GetType(Control).GetMethod("OnClick", flags).Invoke(h.Grid(), {EventArgs.Empty})
                 h.GoToDay(3)
                 Assert.Equal(0, h.Grid().Rows.Count)
                 Assert.False(h.Grid().Enabled)

@@ -163,6 +163,18 @@ Namespace Infrastructure.Control
             End Try
         End Sub
 
+        ''' <summary>
+        ''' End and Ctrl+End go to the last visible column of the row, or of the last row, as does
+        ''' Shift with them where no range is selected; Mono's grid goes to the last column even
+        ''' when it is hidden, and then has no current cell.
+        ''' </summary>
+        Protected Overrides Function ProcessDataGridViewKey(ByVal e As KeyEventArgs) As Boolean
+            If e.KeyCode <> Keys.End OrElse (e.Shift AndAlso MultiSelect) OrElse CurrentCell Is Nothing Then Return MyBase.ProcessDataGridViewKey(e)
+            Dim lastColumn As DataGridViewColumn = Columns.Cast(Of DataGridViewColumn)().Where(Function(column) column.Visible).OrderBy(Function(column) column.DisplayIndex).Last()
+            CurrentCell = Me(lastColumn.Index, If(e.Control, Rows.Count - 1, CurrentCell.RowIndex))
+            Return True
+        End Function
+
         Protected Overrides Sub OnDataBindingComplete(ByVal e As DataGridViewBindingCompleteEventArgs)
             If e.ListChangedType = ListChangedType.Reset Then RowEditing = -1
             MyBase.OnDataBindingComplete(e)
