@@ -22,6 +22,7 @@ Namespace Infrastructure.Control
         Private _addRowButton, _removeRowButton As Button
         Private _boundItemType As Type
         Private _manager As CurrencyManager
+        Private _userMove As Boolean
 
         ''' <summary>
         ''' The row whose cell edit began last, or -1.
@@ -169,10 +170,46 @@ Namespace Infrastructure.Control
         ''' when it is hidden, and then has no current cell.
         ''' </summary>
         Protected Overrides Function ProcessDataGridViewKey(ByVal e As KeyEventArgs) As Boolean
-            If e.KeyCode <> Keys.End OrElse (e.Shift AndAlso MultiSelect) OrElse CurrentCell Is Nothing Then Return MyBase.ProcessDataGridViewKey(e)
-            Dim lastColumn As DataGridViewColumn = Columns.Cast(Of DataGridViewColumn)().Where(Function(column) column.Visible).OrderBy(Function(column) column.DisplayIndex).Last()
-            CurrentCell = Me(lastColumn.Index, If(e.Control, Rows.Count - 1, CurrentCell.RowIndex))
-            Return True
+            _userMove = True
+            Try
+                If e.KeyCode <> Keys.End OrElse (e.Shift AndAlso MultiSelect) OrElse CurrentCell Is Nothing Then Return MyBase.ProcessDataGridViewKey(e)
+                Dim lastColumn As DataGridViewColumn = Columns.Cast(Of DataGridViewColumn)().Where(Function(column) column.Visible).OrderBy(Function(column) column.DisplayIndex).Last()
+                CurrentCell = Me(lastColumn.Index, If(e.Control, Rows.Count - 1, CurrentCell.RowIndex))
+                Return True
+            Finally
+                _userMove = False
+            End Try
+        End Function
+
+        ''' <summary>
+        ''' A click is the user's move, as is a key. Mono's grid selects the clicked cell even where
+        ''' the current cell stays; the selection stays with the current cell.
+        ''' </summary>
+        Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
+            _userMove = True
+            Try
+                MyBase.OnMouseDown(e)
+            Finally
+                _userMove = False
+            End Try
+            If CurrentCell IsNot Nothing AndAlso Not CurrentCell.Selected Then
+                ClearSelection()
+                CurrentCell.Selected = True
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' While RowValid is False, a click or a key does not move the current cell to another
+        ''' row; a value still in its editor is committed first, so the row is judged with it.
+        ''' Moves within the row and the grid's own moves, as for a new list, a removed row or a
+        ''' cell set by code, stay free. Mono's grid raises no RowValidating for such a move.
+        ''' </summary>
+        Protected Overrides Function SetCurrentCellAddressCore(ByVal columnIndex As Integer, ByVal rowIndex As Integer, ByVal setAnchorCellAddress As Boolean, ByVal validateCurrentCell As Boolean, ByVal throughMouseClick As Boolean) As Boolean
+            If _userMove AndAlso CurrentCell IsNot Nothing AndAlso rowIndex <> CurrentCell.RowIndex Then
+                EndEdit()
+                If Not RowValid Then Return False
+            End If
+            Return MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
         End Function
 
         Protected Overrides Sub OnDataBindingComplete(ByVal e As DataGridViewBindingCompleteEventArgs)
