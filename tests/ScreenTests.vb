@@ -106,6 +106,9 @@ Public Class ScreenTests
                 Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
                 GetType(Control).GetMethod("OnKeyDown", flags).Invoke(h.Grid(), {New KeyEventArgs(Keys.End)})
                 Assert.True(h.Grid().CurrentCell.Visible)
+                GetType(Control).GetMethod("ProcessDialogKey", flags).Invoke(h.Grid(), {Keys.Tab})
+                Assert.True(h.Grid().CurrentCell.Visible)
+                Assert.Equal(1, h.Grid().CurrentCell.RowIndex)
                 GetType(Control).GetMethod("OnClick", flags).Invoke(h.Grid(), {EventArgs.Empty})
                 h.GoToDay(3)
                 Assert.Equal(0, h.Grid().Rows.Count)

@@ -166,15 +166,23 @@ Namespace Infrastructure.Control
 
         ''' <summary>
         ''' End and Ctrl+End go to the last visible column of the row, or of the last row, as does
-        ''' Shift with them where no range is selected; Mono's grid goes to the last column even
-        ''' when it is hidden, and then has no current cell.
+        ''' Shift with them where no range is selected. Tab and Shift+Tab go to the next or previous
+        ''' visible cell, on to the next or previous row; past the grid's last or first cell the
+        ''' focus moves on and the cell stays. Mono's grid goes to hidden columns too, and then has
+        ''' no current cell.
         ''' </summary>
         Protected Overrides Function ProcessDataGridViewKey(ByVal e As KeyEventArgs) As Boolean
             _userMove = True
             Try
-                If e.KeyCode <> Keys.End OrElse (e.Shift AndAlso MultiSelect) OrElse CurrentCell Is Nothing Then Return MyBase.ProcessDataGridViewKey(e)
-                Dim lastColumn As DataGridViewColumn = Columns.Cast(Of DataGridViewColumn)().Where(Function(column) column.Visible).OrderBy(Function(column) column.DisplayIndex).Last()
-                CurrentCell = Me(lastColumn.Index, If(e.Control, Rows.Count - 1, CurrentCell.RowIndex))
+                If (e.KeyCode <> Keys.End AndAlso e.KeyCode <> Keys.Tab) OrElse (e.KeyCode = Keys.End AndAlso e.Shift AndAlso MultiSelect) OrElse CurrentCell Is Nothing Then Return MyBase.ProcessDataGridViewKey(e)
+                Dim visibleColumns As List(Of DataGridViewColumn) = Columns.Cast(Of DataGridViewColumn)().Where(Function(column) column.Visible).OrderBy(Function(column) column.DisplayIndex).ToList()
+                If e.KeyCode = Keys.End Then
+                    CurrentCell = Me(visibleColumns.Last().Index, If(e.Control, Rows.Count - 1, CurrentCell.RowIndex))
+                    Return True
+                End If
+                Dim cellNumber As Integer = CurrentCell.RowIndex * visibleColumns.Count + visibleColumns.IndexOf(CurrentCell.OwningColumn) + If(e.Shift, -1, 1)
+                If cellNumber < 0 OrElse cellNumber >= Rows.Count * visibleColumns.Count Then Return False
+                CurrentCell = Me(visibleColumns(cellNumber Mod visibleColumns.Count).Index, cellNumber \ visibleColumns.Count)
                 Return True
             Finally
                 _userMove = False
